@@ -26,7 +26,7 @@ Public Class dlgSetDUTSampleRate
                 AFG.PortName = AFGCOMPortName
             Case "GPIB"
                 AFG = New AFGGPIB
-                AFG.PortName = AFGGPIBDescript
+                AFG.PrimaryAddress = AFGGPIBDescript
         End Select
         Try
             InterruptSend = False

@@ -240,7 +240,7 @@ Public Class frmSendOutProgress
             Else
                 MsgString = "传输进度"
             End If
-            Me.Text = "c6"
+            Me.Text = MsgString
             lblProgressMsg.Text = ""
             System.Windows.Forms.Application.DoEvents()
             i = 0
@@ -535,7 +535,7 @@ Public Class frmSendOutProgress
                 Select Case SelectedInterface
                     Case "GPIB"
                         AFG = New AFGGPIB
-                        AFG.PortName = AFGGPIBDescript
+                        AFG.PrimaryAddress = AFGGPIBDescript
                         CountInitVal = 1
                     Case Else
                         AFG = New AFGCOM
@@ -591,9 +591,9 @@ Public Class frmSendOutProgress
                         End If
                         Exit Sub
                     End If
-                    ' Each section asks for ThisSectionLen points starting at ThisSectionStartIdx;
-                    ' replies arrive as two bytes per point.
-                    AFG.SendCMD("DATA:READ " & ThisSectionStartIdx & "," & ThisSectionLen, vbCrLf)
+                    ' Each section asks for ThisSectionLen points starting at StartPoint plus
+                    ' ThisSectionStartIdx; replies arrive as two bytes per point.
+                    AFG.SendCMD("DATA:READ " & StartPoint + ThisSectionStartIdx & "," & ThisSectionLen, vbCrLf)
                     AFG.delay(300)
                     DataLen = 0
                     dataSendTS = timeGetTime
