@@ -48,9 +48,10 @@ Public Class frmSendOutProgress
 
 
     Private Sub frmSendOutProgress_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' The reference is kept: Mono closes a modal form as soon as Interrupt sets its
+        ' DialogResult, while the send that runs under btnSend_Click still uses AFG.
         If Not IsNothing(AFG) Then
             AFG.dispose()
-            AFG = Nothing
         End If
 
     End Sub

@@ -31,11 +31,13 @@ Public Module Ui
                      Catch ex As Exception
                          Failure = ex
                      Finally
+                         If Failure Is Nothing Then Failure = HandlerFailure
+                         HandlerFailure = Nothing
                          CloseAll()
                          Done.Set()
                      End Try
                  End Sub)
-        Done.WaitOne()
+        If Not Done.WaitOne(120000) Then Throw New TimeoutException("The program did not return in two minutes.")
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
@@ -47,7 +49,7 @@ Public Module Ui
                             Answers.Dequeue()
                             ' Posted, so that the tick ends first: a timer does not tick inside its
                             ' own handler, and the handler may open the next dialog.
-                            f.BeginInvoke(Handler, f)
+                            f.BeginInvoke(New Action(Sub() Guard(Sub() Handler(CType(f, T)))))
                             Return True
                         End Function)
         If Poll Is Nothing Then
@@ -63,6 +65,24 @@ Public Module Ui
                             Handler(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                             f.Close()
                         End Sub, Function(f) f.GetType().Name = "MessageBoxForm")
+    End Sub
+
+    Private HandlerFailure As Exception
+
+    ''' <summary>
+    ''' Keeps the first failure of a handler for Run to throw, and closes the dialogs so that
+    ''' the program's code returns.
+    ''' </summary>
+    Private Sub Guard(ByVal Handler As Action)
+        Try
+            Handler()
+        Catch ex As Exception
+            If HandlerFailure Is Nothing Then HandlerFailure = ex
+            Answers.Clear()
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                If f.Modal Then f.Close()
+            Next
+        End Try
     End Sub
 
     Private Sub Answer_Tick(ByVal sender As Object, ByVal e As EventArgs)
