@@ -18,7 +18,7 @@ Public Class AFGGPIB
     Private Const DefaultSuffix As String = ControlChars.CrLf
 
 #Region "Some API Timer Functions"
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Int64
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
     Public Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef X As Int64) As Int16
     Public Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef X As Int64) As Int16
 #End Region
@@ -64,7 +64,12 @@ Public Class AFGGPIB
 
                 Try
                     ' PriAddress must fit in a byte; outside 0 to 255 CByte throws, and the
-                    ' general handler below shows it in a message box.
+                    ' general handler below shows it in a message box. A session left from an
+                    ' earlier attempt is released first.
+                    If (bnisOpen) Then
+                        mbSession.Dispose()
+                        bnisOpen = False
+                    End If
                     mbSession = New Device(BoardNo, CByte(PriAddress))
                     'The resource is ready to use 
                     bnisOpen = True
@@ -94,6 +99,7 @@ Public Class AFGGPIB
                 Else
                     If (bnisOpen) Then
                         mbSession.Dispose()
+                        bnisOpen = False
                     End If
                     Throw ee
                 End If
@@ -107,6 +113,7 @@ Public Class AFGGPIB
         Else
             If (bnisOpen) Then
                 mbSession.Dispose()
+                bnisOpen = False
             End If
             Return False
         End If
@@ -120,6 +127,7 @@ Public Class AFGGPIB
                 Me.SendCMD(("system:local"))
                 Delay(100)
                 mbSession.Dispose()
+                bnisOpen = False
             End If
         Catch e As Exception
             Throw e
@@ -207,8 +215,8 @@ Public Class AFGGPIB
         Return False
     End Function
     ''' <summary>
-    ''' Called when the asynchronous write finishes; only a successful EndWrite releases the waiting
-    ''' loop.
+    ''' Called when the asynchronous write finishes; it releases the waiting loop, and a failed
+    ''' EndWrite is shown first.
     ''' </summary>
     Private Sub OnWriteComplete(ByVal result As IAsyncResult)
         Try
@@ -217,6 +225,7 @@ Public Class AFGGPIB
             Dim jobId As String = CInt(result.AsyncState).ToString()
             WriteCompleted = True
         Catch ex As Exception
+            WriteCompleted = True
             MessageBox.Show(ex.Message)
         End Try
     End Sub

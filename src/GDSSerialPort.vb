@@ -5,7 +5,7 @@ Public Class GDSSerialPort
     Inherits Control
 
     Public WithEvents SerialPort1 As SerialPort = New SerialPort
-    Declare Function timeGetTime Lib "winmm.dll" Alias "timeGetTime" () As Long
+    Declare Function timeGetTime Lib "winmm.dll" Alias "timeGetTime" () As UInteger
     Declare Function QueryPerformanceCounter Lib "Kernel32" Alias "QueryPerformanceCounter" (ByRef X As Long) As Short
     Declare Function QueryPerformanceFrequency Lib "Kernel32" Alias "QueryPerformanceFrequency" (ByRef X As Long) As Short
     Private RdByte() As Byte
@@ -129,10 +129,11 @@ Public Class GDSSerialPort
             Catch ex As Exception
                 ErrAmount += 1
                 ' UnauthorizedAccessException is retried. The fourth one is rethrown. An
-                ' IOException ends Connect silently and leaves Connected unchanged.
+                ' IOException ends Connect silently with Connected False.
                 If ex.GetType.Name = "UnauthorizedAccessException" And ErrAmount <= 3 Then
                     tryagain = True
                 ElseIf ex.GetType.Name = "IOException" Then
+                    IConnected = False
                 Else
                     Throw ex
                 End If
@@ -142,6 +143,7 @@ Public Class GDSSerialPort
     Public Sub Disconnect()
         Try
             If SerialPort1.IsOpen Then SerialPort1.Close()
+            IConnected = False
         Catch ex As Exception
             Throw ex
         End Try
@@ -543,7 +545,7 @@ Public Class GDSSerialPort
         SerialPort1.WriteTimeout = 1000
     End Sub
     Private Sub GDSSerialPort_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-
+        SerialPort1.Dispose()
     End Sub
 
 End Class

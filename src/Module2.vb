@@ -21,7 +21,7 @@ Module Module2
     Public afgselectvalue As dlgSelectAFG
     Public ActiveForm1 As Form1
 
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Int64
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
 
     ''' <summary>
     ''' Waits Delay_mS milliseconds, polling every 10 ms and pumping messages so the form stays

@@ -64,6 +64,7 @@ Public Class dlgSampleRate
                     Case "MSA/S" : If nupdnSamplerate.Value > 20 Then nupdnSamplerate.Value = 20
                     Case "KSA/S" : If nupdnSamplerate.Value > 20000 Then nupdnSamplerate.Value = 20000
                     Case "SA/S"
+                        If nupdnSamplerate.Value > 20000000 Then nupdnSamplerate.Value = 20000000
 
                 End Select
         End Select
@@ -86,6 +87,7 @@ Public Class dlgSampleRate
                     Case "MSA/S" : If nupdnSamplerate.Value > 20 Then nupdnSamplerate.Value = 20
                     Case "KSA/S" : If nupdnSamplerate.Value > 20000 Then nupdnSamplerate.Value = 20000
                     Case "SA/S"
+                        If nupdnSamplerate.Value > 20000000 Then nupdnSamplerate.Value = 20000000
 
                 End Select
         End Select

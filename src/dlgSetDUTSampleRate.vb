@@ -96,7 +96,7 @@ Public Class dlgSetDUTSampleRate
                     Case Else
 
                 End Select
-                AFG.sendcmd("SOURce1:ARB:RATE " & CStr(rate)) 'SEE ALSO KNOT COMMAND
+                AFG.sendcmd("SOURce1:ARB:RATE " & rate.ToString(Globalization.CultureInfo.InvariantCulture)) 'SEE ALSO KNOT COMMAND
 
                 Delay(300)
             End If
@@ -122,7 +122,7 @@ Public Class dlgSetDUTSampleRate
         ' If the reply does not parse, the fields keep their previous contents and no error is
         ' shown.
         Try
-            rates = Double.Parse(s, Globalization.NumberStyles.Any)
+            rates = Double.Parse(s, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
 
             ' Picks the largest unit the rate reaches, so the box stays short; e.g. 2,500,000
             ' shows as "2.5" MSa/s and 1,234 as "1.234" KSa/s.

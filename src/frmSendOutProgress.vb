@@ -552,6 +552,7 @@ Public Class frmSendOutProgress
                     End If
                 Catch ex As Exception
                     Connected = False
+                    AFG.Dispose()
                     AFG = Nothing
                     Delay(100)
                     i += 1
@@ -597,6 +598,7 @@ Public Class frmSendOutProgress
                     AFG.SendCMD("DATA:READ " & StartPoint + ThisSectionStartIdx & "," & ThisSectionLen, vbCrLf)
                     AFG.delay(300)
                     DataLen = 0
+                    IsSectionReadFinished = False
                     dataSendTS = timeGetTime
                     Dim CurPartFinishedPercent As Double
                     Do ' The whole loop for read the whole wave. Including the wave data come in several serial data-package.
@@ -751,13 +753,15 @@ Public Class frmSendOutProgress
         Dim stateMsg As String
         Dim lastStatus As String
         Try
-            ' WriteCompleted is set only after EndWrite returns without throwing.
+            ' WriteCompleted is set when EndWrite returns and when it throws, as it does after
+            ' Terminate, so that the waiting loop ends either way.
             AFG.mbSession.EndWrite(result)
             lastStatus = AFG.mbSession.LastStatus.ToString()
             stateMsg = CInt(result.AsyncState).ToString()
             WriteCompleted = True
 
         Catch ex As Exception
+            WriteCompleted = True
             MessageBox.Show(ex.Message)
 
         End Try

@@ -11,10 +11,20 @@ Namespace NationalInstruments.NI4882
         [End] = &H2000
     End Enum
 
+    Public Class GpibException
+        Inherits Exception
+
+        Public Sub New(ByVal Message As String)
+            MyBase.New(Message)
+        End Sub
+    End Class
+
     Public Class Device
         Implements IDisposable
 
         Private Const TimeoutMs As Integer = 1000
+        ''' <summary>Bytes a read takes at the most, as the driver's default buffer does.</summary>
+        Private Const DefaultBufferSize As Integer = 1000
         ''' <summary>Bytes a chunk of BeginWrite; one chunk a millisecond is about 1 MB/s.</summary>
         Private Const ChunkBytes As Integer = 1000
         Private ReadOnly Afg As EmulatedAfg
@@ -45,11 +55,14 @@ Namespace NationalInstruments.NI4882
             Return System.Text.Encoding.ASCII.GetString(ReadByteArray())
         End Function
 
-        ''' <summary>Reads the AFG's pending reply; TimeoutException when none comes in time.</summary>
+        ''' <summary>
+        ''' Reads the AFG's pending reply, DefaultBufferSize bytes at the most; TimeoutException when
+        ''' none comes in time.
+        ''' </summary>
         Public Function ReadByteArray() As Byte()
             Dim Until As DateTime = DateTime.UtcNow.AddMilliseconds(TimeoutMs)
             Do
-                Dim Bytes() As Byte = Afg.TakeOutput()
+                Dim Bytes() As Byte = Afg.TakeOutput(DefaultBufferSize)
                 If Bytes.Length > 0 Then
                     Status = GpibStatusFlags.IOComplete Or GpibStatusFlags.End
                     Return Bytes
@@ -90,13 +103,15 @@ Namespace NationalInstruments.NI4882
             Return Op
         End Function
 
+        ''' <summary>Waits for the write; a terminated one ends in a GpibException, as an aborted one does.</summary>
         Public Sub EndWrite(ByVal asyncResult As IAsyncResult)
             asyncResult.AsyncWaitHandle.WaitOne()
+            If CType(asyncResult, WriteOperation).Terminated Then Throw New GpibException("Asynchronous I/O operation aborted.")
             Status = GpibStatusFlags.IOComplete Or GpibStatusFlags.End
         End Sub
 
         ''' <summary>
-        ''' Stops a pending write and clears the AFG's input; the write still completes.
+        ''' Stops a pending write and clears the AFG's input; EndWrite then throws.
         ''' </summary>
         Public Sub Terminate(ByVal asyncResult As IAsyncResult)
             CType(asyncResult, WriteOperation).Terminated = True

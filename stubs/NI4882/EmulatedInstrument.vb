@@ -20,11 +20,11 @@ Namespace InstrumentEmulation
             End SyncLock
         End Sub
 
-        ''' <summary>Takes every reply byte queued so far; empty when there is none.</summary>
-        Public Function TakeOutput() As Byte()
+        ''' <summary>Takes the reply bytes queued so far, Most at the most; empty when there is none.</summary>
+        Public Function TakeOutput(Optional ByVal Most As Integer = Integer.MaxValue) As Byte()
             SyncLock Gate
-                Dim Bytes() As Byte = Output.ToArray()
-                Output.Clear()
+                Dim Bytes() As Byte = Output.Take(Most).ToArray()
+                Output.RemoveRange(0, Bytes.Length)
                 Return Bytes
             End SyncLock
         End Function

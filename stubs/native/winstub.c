@@ -29,7 +29,7 @@ static int64_t now_us(void)
     return (int64_t)ts.tv_sec * 1000000 + ts.tv_nsec / 1000;
 }
 
-int64_t timeGetTime(void) { return now_us() / 1000; }
+uint32_t timeGetTime(void) { return (uint32_t)(now_us() / 1000); }
 
 int16_t QueryPerformanceCounter(int64_t *count) { *count = now_us(); return 1; }
 

@@ -23,6 +23,8 @@ Public Class GdsTests
                                        Assert.Equal("EM000001", Scope.SerialNumber)
                                        Assert.Equal(3, Scope.ProductSeries)
                                        Assert.True(Scope.Connected)
+                                       Scope.Disconnect()
+                                       Assert.False(Scope.Connected)
                                    End Sub)
     End Sub
 

@@ -48,12 +48,16 @@ Public Class GpibTests
                    Dim Main As mdiMain = Start("22")
                    Module2.ActiveForm1.PasteWaveOver(New Double(1048575) {}, True)
                    Dim Form As frmSendOutProgress = Nothing
+                   Dim Message As String = ""
                    Ui.Answer(Of frmSendOutProgress)(Sub(f)
                                                         Form = f
                                                         f.btnSend.PerformClick()
                                                     End Sub)
                    Ui.Answer(Of frmSendOutProgress)(Sub(f) f.btnInterrupt.PerformClick(), Function(f) f.ProgressBar1.Value > 0)
+                   ' The aborted write's error is shown, and the send then ends.
+                   Ui.AnswerMessage(Sub(m) Message = m)
                    Main.SendToAFGToolStripMenuItem.PerformClick()
+                   Assert.NotEqual("", Message)
                    Assert.False(Form.Visible)
                End Sub)
         Assert.Empty(Afg.Memory)
@@ -101,6 +105,9 @@ Public Class GpibTests
                        EmulatedAfg.AtAddress(25).Model = CStr(Entry(0))
                        Dim AFG As New AFGGPIB With {.PrimaryAddress = 25}
                        Assert.Equal(CBool(Entry(1)), AFG.Connect())
+                       Assert.Equal(CBool(Entry(1)), AFG.IsOpen)
+                       AFG.Disconnect()
+                       Assert.False(AFG.IsOpen)
                    Next
                End Sub)
     End Sub
