@@ -118,7 +118,8 @@ Public Class dlgSetDUTSampleRate
         Dim rates As Double
         Call Connect()
         Call Delay(300)
-        AFG.SendQuery("SOURce1:ARB:RATE?", s)
+        ' Without a connection there is no session to ask, and the fields stay as they are.
+        If AFGIsConnected Then AFG.SendQuery("SOURce1:ARB:RATE?", s)
         ' If the reply does not parse, the fields keep their previous contents and no error is
         ' shown.
         Try

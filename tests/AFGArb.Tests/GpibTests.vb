@@ -99,6 +99,21 @@ Public Class GpibTests
     End Sub
 
     <Fact()> _
+    Public Sub SampleRateDialogStaysOpenWhenNoSessionCanBeMade()
+        Ui.Run(Sub()
+                   ' No GPIB session can be made at 300; each of the three attempts shows why.
+                   Dim Main As mdiMain = Start("300")
+                   Dim Messages As Integer = 0
+                   For i As Integer = 1 To 3
+                       Ui.AnswerMessage(Sub(m) Messages += 1)
+                   Next
+                   Ui.Answer(Of dlgSetDUTSampleRate)(Sub(d) d.Cancel_Button.PerformClick())
+                   Main.AFGSampleRateToolStripMenuItem.PerformClick()
+                   Assert.Equal(3, Messages)
+               End Sub)
+    End Sub
+
+    <Fact()> _
     Public Sub ConnectAcceptsOnlyAnIdentityWithAFGOrFI()
         Ui.Run(Sub()
                    For Each Entry As Object() In {New Object() {"AFG-3051", True}, New Object() {"SFI-100", True}, New Object() {"XYZ-100", False}}
