@@ -24,7 +24,7 @@ Public Class GDSSerialPort
     Private PerformFreq As Long
     Private ErrMessage As ErrorMessage
     Private TPointCount As Integer
-    Private IProductSeries As Integer = 2
+    Private IProductSeries As Integer = SeriesName.GDS1000
 
     Private IADFullScale As Integer = 100
     Private IADBaseScale As Integer = -100
@@ -107,18 +107,17 @@ Public Class GDSSerialPort
                     Else
                         IConnected = False
                     End If
-                    ' The numbers match the SeriesName values.
                     Select Case Replace(UCase(IModel), " ", "")
-                        Case "GDS-1022", "GDS-1042", "GDS-1062", "GDS-1102" : IProductSeries = 2     'GDSN
-                        Case "GDS-1062A", "GDS-1102A", "GDS-1152A" : IProductSeries = 3 'GDSN2
-                        Case "GDS-2062", "GDS-2102", "GDS-2202", "GDS-2064", "GDS-2104", "GDS-2204" : IProductSeries = 1 'GDSX
+                        Case "GDS-1022", "GDS-1042", "GDS-1062", "GDS-1102" : IProductSeries = SeriesName.GDS1000     'GDSN
+                        Case "GDS-1062A", "GDS-1102A", "GDS-1152A" : IProductSeries = SeriesName.GDS1000A 'GDSN2
+                        Case "GDS-2062", "GDS-2102", "GDS-2202", "GDS-2064", "GDS-2104", "GDS-2204" : IProductSeries = SeriesName.GDS2000 'GDSX
                         Case "GDS-806C", "GDS-810C", "GDS-820C", "GDS-840C", _
-                        "GDS-806S", "GDS-810S", "GDS-820S", "GDS-840S", "GDS-806", "GDS-810", "GDS-820", "GDS-840" : IProductSeries = 0     'GDS800
+                        "GDS-806S", "GDS-810S", "GDS-820S", "GDS-840S", "GDS-806", "GDS-810", "GDS-820", "GDS-840" : IProductSeries = SeriesName.GDS800     'GDS800
                         Case Else
                             ' Any model that is not listed but contains "DS" (any case) is treated
-                            ' as series 2. Anything else gets -1 and Connected is False.
+                            ' as GDS1000. Anything else gets -1 and Connected is False.
                             If InStr(IModel, "DS", CompareMethod.Text) > 0 Then
-                                IProductSeries = 2
+                                IProductSeries = SeriesName.GDS1000
                             Else
                                 IProductSeries = -1
                                 IConnected = False
@@ -408,16 +407,16 @@ Public Class GDSSerialPort
         Dim DataIdx_Start, DataIdx_End As Integer
         Try
             Select Case ProductSeries
-                Case 2 'N
+                Case SeriesName.GDS1000 'N
                     ' Record length is picked by ProductSeries, so Connect must have set it from
                     ' the model first. A value with no Case here sends nothing, and the drain
                     ' below then reads whatever is already waiting.
                     SerialPort1.Write(":ACQuire:LENGth 0" & vbCrLf)
-                Case 3 'N2
+                Case SeriesName.GDS1000A 'N2
                     SerialPort1.Write(":ACQuire:LENGth 0" & vbCrLf)
-                Case 1 'X
+                Case SeriesName.GDS2000 'X
                     SerialPort1.Write(":ACQuire:LENGth 1" & vbCrLf)
-                Case 0 '800
+                Case SeriesName.GDS800 '800
                     SerialPort1.Write(":ACQuire:LENGth 3" & vbCrLf)
             End Select
             ' Gives the instrument time to answer, then drains any pending input so it is not read

@@ -97,8 +97,7 @@ Public Class dlgSampleRate
         afgvalue = afgselectvalue.selectvalue
         Select Case afgvalue
             Case 1
-                ' 4096 is 2^12, the DefaultPoints set for AFG2000.
-                If nupdnHLength.Value > 4096 Then nupdnHLength.Value = 4096
+                If nupdnHLength.Value > DefaultPoints Then nupdnHLength.Value = DefaultPoints
         End Select
     End Sub
 End Class

@@ -151,7 +151,7 @@ Public Class frmSendOutProgress
                 ' With selectvalue 1, the start point must be 0 to 4094, the last point (start +
                 ' length - 1) at most 4096, and the address 0 to 9. Other selectvalue values are
                 ' not checked.
-                If Module2.SendOutWaveStartPoint > 2 ^ 12 - 2 Or Module2.SendOutWaveStartPoint < 0 Then
+                If Module2.SendOutWaveStartPoint > DefaultPoints - 2 Or Module2.SendOutWaveStartPoint < 0 Then
                     If mdiMain.languageOK Then
                         ValueError = "Start point for 0 to 4095!"
                         MsgBox(ValueError)
@@ -161,7 +161,7 @@ Public Class frmSendOutProgress
                     End If
                     Exit Sub
                 End If
-                If Module2.SendOutWaveStopPoint > 2 ^ 12 Then
+                If Module2.SendOutWaveStopPoint > DefaultPoints Then
                     If mdiMain.languageOK Then
                         ValueError2 = "Wave length for 1 to 4096!"
                         MsgBox(ValueError2)
