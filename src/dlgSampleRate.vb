@@ -19,7 +19,7 @@ Public Class dlgSampleRate
 
         ActiveForm1.SampleRate = SampleRate
         ' EditWidth is one less than the point count, e.g. 20000 points gives 19999.
-        ActiveForm1.EditWidth = Convert.ToDouble(nupdnHLength.Value - 1)
+        ActiveForm1.EditWidth = nupdnHLength.Value - 1
         ActiveForm1.RedrawForm(True)
         ' Copied into UndoArray(0) after RedrawForm so the first undo entry holds the same width.
         ActiveForm1.UndoArray(0).EditWidth = ActiveForm1.EditWidth

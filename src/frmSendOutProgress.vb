@@ -143,7 +143,7 @@ Public Class frmSendOutProgress
         Dim ValueError3 As String
 
         Module2.SendOutWaveStartPoint = Long.Parse(txtStartPoint.Text, Globalization.NumberStyles.Any)
-        Module2.SendOutWaveStopPoint = Long.Parse(txtLength.Text, Globalization.NumberStyles.Any) + Long.Parse(SendOutWaveStartPoint, Globalization.NumberStyles.Any) - 1
+        Module2.SendOutWaveStopPoint = Long.Parse(txtLength.Text, Globalization.NumberStyles.Any) + SendOutWaveStartPoint - 1
         Module2.SendToMemoryAddress = Long.Parse(txtStartAddress.Text, Globalization.NumberStyles.Any)
 
         Select Case afgselectvalue.selectvalue
@@ -205,7 +205,7 @@ Public Class frmSendOutProgress
         btnSend.Enabled = True
         System.Windows.Forms.Application.DoEvents()
         Me.DialogResult = Windows.Forms.DialogResult.OK
-        Debug.Print("Spent time on sending wave = " & CStr((timeGetTime - ts) / 1000) & "seconds")
+        Debug.Print("Spent time on sending wave = " & (timeGetTime - ts) / 1000 & "seconds")
         Me.Close()
     End Sub
     Public Sub SendWaveToAFG_USB_SingleTime(ByRef WaveData() As Double, ByVal StartPoint As Long, ByVal StopPoint As Long, Optional ByVal StartMemoryAddress As Long = 0)
@@ -357,7 +357,7 @@ Public Class frmSendOutProgress
                     cmdByte(UBound(cmdByte) - 1) = 13
                     cmdByte(UBound(cmdByte)) = 10
 
-                    Debug.Print("Spent time on build array (bytes:" & l & ", Points:" & WaveLength & ") => " & CStr((timeGetTime - ts) / 1000) & "Seconds")
+                    Debug.Print("Spent time on build array (bytes:" & l & ", Points:" & WaveLength & ") => " & (timeGetTime - ts) / 1000 & "Seconds")
 
                     ' i here is the count of points copied by the loop above; a section with no
                     ' copied points is not written.
@@ -393,7 +393,7 @@ Public Class frmSendOutProgress
                                     End If
                                     AFG.Write(cmdByte, sentCount, PartLen)
                                     sentCount += PartLen
-                                    CurPartFinishedPercent = CDbl(sentCount * 100) / CDbl(cmdByte.Length)
+                                    CurPartFinishedPercent = sentCount * 100 / cmdByte.Length
                                     If CurPartFinishedPercent > ProgressBar1.Maximum Then
                                         CurPartFinishedPercent = ProgressBar1.Maximum
                                     End If
@@ -404,14 +404,14 @@ Public Class frmSendOutProgress
                                     ' estimate, so the shown value never rises.
                                     ThisTimeRemain = CInt(((timeGetTime - tsByteSent) / CurPartFinishedPercent) * (100 - CurPartFinishedPercent) / 1000 + 1)
                                     If MinTimeRemain > ThisTimeRemain Then
-                                        MinTimeRemain = CInt(ThisTimeRemain)
+                                        MinTimeRemain = ThisTimeRemain
                                     End If
                                     If mdiMain.languageOK Then
                                         Msg = "Evaluating remaining : "
                                     Else
                                         Msg = "预计剩余时间为："
                                     End If
-                                    lblProgressMsg.Text = Msg & CStr(MinTimeRemain) & " Sec."
+                                    lblProgressMsg.Text = Msg & MinTimeRemain & " Sec."
                                     ' DoEvents lets an Interrupt click run and set InterruptSend
                                     ' between chunks.
                                     System.Windows.Forms.Application.DoEvents()
@@ -448,7 +448,7 @@ Public Class frmSendOutProgress
                 Loop
                 AFG.Disconnect()
                 ProgressBar1.Value = ProgressBar1.Maximum
-                lblProgressMsg.Text = "Evaluating remaining : " & CStr(0) & " Sec."
+                lblProgressMsg.Text = "Evaluating remaining : 0 Sec."
                 System.Windows.Forms.Application.DoEvents()
             Else
                 If mdiMain.languageOK Then
@@ -507,9 +507,9 @@ Public Class frmSendOutProgress
         ' Ceiling division into sections. Example: 25,000 points in 10,000-point sections give 3
         ' sets of 10,000, 10,000 and 5,000.
         If WaveLength Mod SectionLength <> 0 Then
-            TotalSets = Int(CDbl(WaveLength) / CDbl(SectionLength)) + 1
+            TotalSets = Int(WaveLength / SectionLength) + 1
         Else
-            TotalSets = Int(CDbl(WaveLength) / CDbl(SectionLength))
+            TotalSets = Int(WaveLength / SectionLength)
         End If
 
 
@@ -667,7 +667,7 @@ Public Class frmSendOutProgress
                     Next i
                 End If
                 ProgressBar2.Value = ProgressBar2.Maximum
-                lblReadProgress.Text = "Evaluating remaining : " & CStr(0) & " Sec."
+                lblReadProgress.Text = "Evaluating remaining : 0 Sec."
                 System.Windows.Forms.Application.DoEvents()
             Else
                 If mdiMain.languageOK Then
@@ -736,8 +736,8 @@ Public Class frmSendOutProgress
             l = timeGetTime - ts
             ' Measured rate in ms per 1,000 bytes. Example: 4,000 ms for 2,000,000 bytes gives
             ' 2.0.
-            SpendPerKB = CLng(l * 1000) / cmdByte.Length
-            Debug.Print("Spent time on transfer (bytes:" & cmdByte.Length & ") => " & CStr(l / 1000) & "Seconds.  mS/KB = " & CStr(SpendPerKB))
+            SpendPerKB = l * 1000 / cmdByte.Length
+            Debug.Print("Spent time on transfer (bytes:" & cmdByte.Length & ") => " & l / 1000 & "Seconds.  mS/KB = " & SpendPerKB)
         Catch ex As Exception
 
             ' Timeouts return False with no message; other errors are shown.
@@ -802,7 +802,7 @@ Public Class frmSendOutProgress
         If Not IsNothing(WaveImport) Then
             ActiveForm1.PasteWaveOver(WaveImport, True)
         End If
-        Debug.Print("Read Wave 時間：" & CStr((timeGetTime - timeImportBegin) / 1000) & " 秒 , 長度：" & CStr(ImportLength))
+        Debug.Print("Read Wave 時間：" & (timeGetTime - timeImportBegin) / 1000 & " 秒 , 長度：" & ImportLength)
         btnImport.Enabled = True
         Delay(500)
         Me.Close()
