@@ -52,9 +52,6 @@ Public Class AFGGPIB
     ''' </summary>
     Public Function Connect() As Boolean
         Dim a As Int32
-        Dim listString As String
-        Dim inString As String = ""
-        listString = ""
         a = 0
         Dim unAuthenticate As Boolean = False
         Dim pName As String = ""
@@ -196,7 +193,6 @@ Public Class AFGGPIB
     Public Function SendCMD_Bin_Asynchronous(ByRef CommandString() As Byte) As Boolean
         Try
             If (Me.IsOpen) Then
-                Dim outputString As String = ""
                 WriteCompleted = False
                 asyncHandle = mbSession.BeginWrite(CommandString, New AsyncCallback(AddressOf OnWriteComplete), Nothing)
                 ' Spins until OnWriteComplete sets the flag; DoEvents keeps the UI alive, so other
@@ -221,8 +217,6 @@ Public Class AFGGPIB
     Private Sub OnWriteComplete(ByVal result As IAsyncResult)
         Try
             mbSession.EndWrite(result)
-            Dim status As String = mbSession.LastStatus.ToString()
-            Dim jobId As String = CInt(result.AsyncState).ToString()
             WriteCompleted = True
         Catch ex As Exception
             WriteCompleted = True
@@ -281,7 +275,6 @@ Public Class AFGGPIB
                 Optional ByVal TimeOut_S As Integer = 1) As Boolean
         Dim status As Boolean = False
         Dim ts As String
-        Dim timeout As Boolean = False
         ts = ""
 
         Try
@@ -294,7 +287,6 @@ Public Class AFGGPIB
             End If
         Catch e As Exception
             ErrMessage.Message = ErrMessage.Message & e.Message
-            status = False
             ' Unlike SendCMD, failures are rethrown, so Connect can react to the exception type.
             Throw e
         End Try
@@ -308,7 +300,7 @@ Public Class AFGGPIB
         If (Not bnisOpen) Then
             Throw New System.Exception("Port Closed")
         End If
-        Dim status As Boolean = SendQuery("*IDN?", result, 10, ControlChars.Cr, 1)
+        SendQuery("*IDN?", result, 10, ControlChars.Cr, 1)
         Return result
     End Function
 #Region "Private Structures"

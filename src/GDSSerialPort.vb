@@ -307,10 +307,9 @@ Public Class GDSSerialPort
     End Function
     Public Sub GetDUTID(ByRef Manufacturer As String, ByRef ModelName As String, ByRef SerialNumber As String, ByRef FirmwareVer As String)
         Dim outstring As String = ""
-        Dim IsSuccess As Boolean
         Dim Result_Array() As String
         If SerialPort1.IsOpen = False Then Throw New Exception("Serialport Closed")
-        IsSuccess = SendQuery("*IDN?", outstring, 200, ControlChars.Cr, 1)
+        SendQuery("*IDN?", outstring, 200, ControlChars.Cr, 1)
         Result_Array = Split(outstring, ",")
         If Result_Array Is Nothing = False AndAlso UBound(Result_Array) >= 3 Then
             Manufacturer = Trim(Result_Array(0))

@@ -3,7 +3,6 @@
 ''' chosen in dlgSelectAFG.
 ''' </summary>
 Public Class dlgSampleRate
-    Dim afgvalue As Integer
     Dim SampleRate As Double
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
@@ -50,8 +49,7 @@ Public Class dlgSampleRate
 
     Private Sub nupdnSamplerate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nupdnSamplerate.ValueChanged
         ' selectvalue is 0 for AFG3000 (200 MSa/s cap) and 1 for AFG2000 (20 MSa/s cap).
-        afgvalue = afgselectvalue.selectvalue
-        Select Case afgvalue
+        Select Case afgselectvalue.selectvalue
             Case 0
                 Select Case UCase(cboFreqUnit.Text)
                     Case "MSA/S" : If nupdnSamplerate.Value > 200 Then nupdnSamplerate.Value = 200
@@ -73,8 +71,7 @@ Public Class dlgSampleRate
     Private Sub cboFreqUnit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFreqUnit.SelectedIndexChanged
         ' The number is kept when the unit changes, so the caps are applied again here. Example:
         ' 150000 in KSa/s switched to MSa/s is clamped to 200.
-        afgvalue = afgselectvalue.selectvalue
-        Select Case afgvalue
+        Select Case afgselectvalue.selectvalue
             Case 0
                 Select Case UCase(cboFreqUnit.Text)
                     Case "MSA/S" : If nupdnSamplerate.Value > 200 Then nupdnSamplerate.Value = 200
@@ -94,8 +91,7 @@ Public Class dlgSampleRate
     End Sub
 
     Private Sub nupdnHLength_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nupdnHLength.ValueChanged
-        afgvalue = afgselectvalue.selectvalue
-        Select Case afgvalue
+        Select Case afgselectvalue.selectvalue
             Case 1
                 If nupdnHLength.Value > DefaultPoints Then nupdnHLength.Value = DefaultPoints
         End Select

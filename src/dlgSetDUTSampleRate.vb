@@ -72,7 +72,6 @@ Public Class dlgSetDUTSampleRate
     End Sub
     Private Sub SetRate()
         Dim rate As Double
-        Dim cmd As String = ""
 
         Try
 

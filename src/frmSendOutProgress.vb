@@ -138,10 +138,6 @@ Public Class frmSendOutProgress
         If Trim(txtLength.Text) = "" Then txtLength.Text = 0
         If Trim(txtStartAddress.Text) = "" Then txtStartAddress.Text = 0
 
-        Dim ValueError As String
-        Dim ValueError2 As String
-        Dim ValueError3 As String
-
         Module2.SendOutWaveStartPoint = Long.Parse(txtStartPoint.Text, Globalization.NumberStyles.Any)
         Module2.SendOutWaveStopPoint = Long.Parse(txtLength.Text, Globalization.NumberStyles.Any) + SendOutWaveStartPoint - 1
         Module2.SendToMemoryAddress = Long.Parse(txtStartAddress.Text, Globalization.NumberStyles.Any)
@@ -153,31 +149,25 @@ Public Class frmSendOutProgress
                 ' not checked.
                 If Module2.SendOutWaveStartPoint > DefaultPoints - 2 Or Module2.SendOutWaveStartPoint < 0 Then
                     If mdiMain.languageOK Then
-                        ValueError = "Start point for 0 to 4095!"
-                        MsgBox(ValueError)
+                        MsgBox("Start point for 0 to 4095!")
                     Else
-                        ValueError = "起始点范围 0-4095!"
-                        MsgBox(ValueError)
+                        MsgBox("起始点范围 0-4095!")
                     End If
                     Exit Sub
                 End If
                 If Module2.SendOutWaveStopPoint > DefaultPoints Then
                     If mdiMain.languageOK Then
-                        ValueError2 = "Wave length for 1 to 4096!"
-                        MsgBox(ValueError2)
+                        MsgBox("Wave length for 1 to 4096!")
                     Else
-                        ValueError2 = "波长范围1-4096!"
-                        MsgBox(ValueError2)
+                        MsgBox("波长范围1-4096!")
                     End If
                     Exit Sub
                 End If
                 If Module2.SendToMemoryAddress > 9 Or Module2.SendToMemoryAddress < 0 Then
                     If mdiMain.languageOK Then
-                        ValueError3 = "Address for 0 to 9!"
-                        MsgBox(ValueError3)
+                        MsgBox("Address for 0 to 9!")
                     Else
-                        ValueError3 = "地址范围0-9!"
-                        MsgBox(ValueError3)
+                        MsgBox("地址范围0-9!")
                     End If
                     Exit Sub
                 End If
@@ -211,21 +201,16 @@ Public Class frmSendOutProgress
     Public Sub SendWaveToAFG_USB_SingleTime(ByRef WaveData() As Double, ByVal StartPoint As Long, ByVal StopPoint As Long, Optional ByVal StartMemoryAddress As Long = 0)
 
         Dim Cur As Windows.Forms.Cursor
-        Dim CursorChanged As Boolean
         Cur = Me.Cursor
-        Dim Remains As Long
         Dim Msg As String
-        Dim TimeCost As Double
         Dim em As String
         WaveLength = StopPoint - StartPoint + 1
-        Dim TotalSets As Long
         Dim MsgString As String
         Dim i As Long
         Dim j As Long
         Dim l As Long = 0
         Dim ts As Long
         Dim cmdStr As String = ""
-        Dim JobCount As Long = 0
         Dim Connected As Boolean = False
 
         Try
@@ -233,7 +218,6 @@ Public Class frmSendOutProgress
             InterruptSend = False
             Cur = Me.Cursor
             Me.Cursor = Windows.Forms.Cursors.WaitCursor
-            CursorChanged = True
             ProgressBar1.Minimum = 0
             ProgressBar1.Maximum = 100
             If mdiMain.languageOK Then
@@ -470,34 +454,22 @@ Public Class frmSendOutProgress
     Public Sub ReadWaveFromAFG(ByRef WaveData() As Double, ByVal StartPoint As Long, ByVal WaveLength As Long, Optional ByVal SectionLength As Long = 1 * 2 ^ 20)
 
         Dim Cur As Windows.Forms.Cursor
-        Dim CntWavelen As Integer
-        Dim m As Double
-        Dim CursorChanged As Boolean
-        Dim cmdStr As String = ""
-        Dim cmdDataStr As String = ""
         Cur = Me.Cursor
         Dim i As Long
         Dim n As Byte()
         Dim y() As Byte
-        Dim l As Long
         Dim indexing As Long
         Dim TotalSets As Long
         Dim msg As String
         Dim MinSec As Integer
-        Dim ThisTimeRemain As Integer
 
         Dim DataArrived As Boolean
         DataArrived = False
-        Dim DataFinished As Boolean
-        Dim CalWaveLen As Integer
         Dim BufLen As Long = 0
 
-        Dim ErCnt As Integer
         Dim ErrString As String
-        CntWavelen = 0
         Dim ts As Long
         Dim dataSendTS As Long
-        Dim startIdx As Long
         Dim ThisSectionStartIdx As Long
         Dim ThisSectionLen As Long
         Dim TimeOutExpired As Boolean = False
@@ -520,7 +492,6 @@ Public Class frmSendOutProgress
             InterruptSend = False
             Cur = Me.Cursor
             Me.Cursor = Windows.Forms.Cursors.WaitCursor
-            CursorChanged = True
             If mdiMain.languageOK Then
                 msg = "Reading Progress"
             Else
@@ -702,7 +673,6 @@ Public Class frmSendOutProgress
             Dim tos As Integer = 10000
             ts = timeGetTime
             AFG.mbSession.SynchronizeCallbacks = True
-            Dim msg As String = ""
             WriteCompleted = False
             asyncHandle = AFG.mbSession.BeginWrite(CommandString, New AsyncCallback(AddressOf OnWriteComplete), Nothing)
             ' OnWriteComplete sets WriteCompleted, and this loop spins until it does. DoEvents
@@ -750,14 +720,10 @@ Public Class frmSendOutProgress
 
     End Function
     Private Sub OnWriteComplete(ByVal result As IAsyncResult)
-        Dim stateMsg As String
-        Dim lastStatus As String
         Try
             ' WriteCompleted is set when EndWrite returns and when it throws, as it does after
             ' Terminate, so that the waiting loop ends either way.
             AFG.mbSession.EndWrite(result)
-            lastStatus = AFG.mbSession.LastStatus.ToString()
-            stateMsg = CInt(result.AsyncState).ToString()
             WriteCompleted = True
 
         Catch ex As Exception
