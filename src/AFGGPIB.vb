@@ -51,12 +51,12 @@ Public Class AFGGPIB
     ''' rethrowing.
     ''' </summary>
     Public Function Connect() As Boolean
-        Dim a As Int32
-        a = 0
-        Dim unAuthenticate As Boolean = False
+        Dim ErrAmount As Int32
+        ErrAmount = 0
+        Dim tryagain As Boolean = False
         Dim pName As String = ""
         Do
-            unAuthenticate = False
+            tryagain = False
             Try
 
                 Try
@@ -85,12 +85,12 @@ Public Class AFGGPIB
                 pName = GetIDN()
                 Delay(100)
             Catch ee As Exception
-                a += 1
+                ErrAmount += 1
                 ' The counter is incremented before this test, so the retry happens only on the
                 ' first failure; a second UnauthorizedAccessException falls through to dispose and
                 ' rethrow.
-                If ee.GetType().Name = "UnauthorizedAccessException" And a <= 1 Then
-                    unAuthenticate = True
+                If ee.GetType().Name = "UnauthorizedAccessException" And ErrAmount <= 1 Then
+                    tryagain = True
                 ElseIf ee.GetType().Name = "IOException" Then
                     ' do nothing for a scope
                 Else
@@ -101,7 +101,7 @@ Public Class AFGGPIB
                     Throw ee
                 End If
             End Try
-        Loop While unAuthenticate
+        Loop While tryagain
         ' InStr returns a position or 0, so the Or of both results is nonzero when either text
         ' appears, compared case-insensitively.
         If ((InStr(pName, "AFG", CompareMethod.Text) Or _

@@ -114,7 +114,7 @@ Public Class dlgSetDUTSampleRate
 
     Private Sub dlgSetDUTSampleRate_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim s As String = ""
-        Dim rates As Double
+        Dim rate As Double
         Call Connect()
         Call Delay(300)
         ' Without a connection there is no session to ask, and the fields stay as they are.
@@ -122,23 +122,23 @@ Public Class dlgSetDUTSampleRate
         ' If the reply does not parse, the fields keep their previous contents and no error is
         ' shown.
         Try
-            rates = Double.Parse(s, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
+            rate = Double.Parse(s, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
 
             ' Picks the largest unit the rate reaches, so the box stays short; e.g. 2,500,000
             ' shows as "2.5" MSa/s and 1,234 as "1.234" KSa/s.
-            Select Case rates
+            Select Case rate
                 Case Is >= 1000000
 
                     ' The format groups thousands and keeps one to six decimals; NumberStyles.Any
                     ' in SetRate parses that text back.
-                    txtMSRate.Text = Format(rates / 1000000, "###,###,##0.0#####")
+                    txtMSRate.Text = Format(rate / 1000000, "###,###,##0.0#####")
                     cboUnit.Text = "MSa/s"
                 Case Is >= 1000
-                    txtMSRate.Text = Format(rates / 1000, "###,###,##0.0#####")
+                    txtMSRate.Text = Format(rate / 1000, "###,###,##0.0#####")
                     cboUnit.Text = "KSa/s"
 
                 Case Else
-                    txtMSRate.Text = Format(rates, "###,###,##0.0#####")
+                    txtMSRate.Text = Format(rate, "###,###,##0.0#####")
                     cboUnit.Text = "Sa/s"
             End Select
         Catch ex As Exception

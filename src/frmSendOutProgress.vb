@@ -8,7 +8,7 @@ Public Class frmSendOutProgress
     Dim SectionLength As Long = 1 * 2 ^ 20
     Dim CountDown As Long = 1
     Dim CountInitVal As Integer = 10 ' Wait some seconds
-    Public s As String
+    Public SeriesDigit As String
     Dim cmdByte() As Byte
     Dim ThisTimePoints As Integer
     Dim ThisTimePointBytes As Integer
@@ -273,25 +273,25 @@ Public Class frmSendOutProgress
                     Else
                         ThisTimePoints = RemainPoints
                     End If
-                    Dim BNa As String
+                    Dim IDN As String
                     ' The identification reply is read once per section. When selectvalue is 0, a
                     ' "2" at character 15 ends the send with a message. Exit Sub skips the wait
                     ' and Disconnect, while Finally still restores the cursor.
-                    BNa = AFG.getidn
-                    s = Mid(BNa, 15, 1)
+                    IDN = AFG.getidn
+                    SeriesDigit = Mid(IDN, 15, 1)
                     Select Case afgselectvalue.selectvalue
                         Case 0
                             If mdiMain.languageOK Then
                                 Msg = "The machine don't AFG3000"
 
-                                If s = "2" Then
+                                If SeriesDigit = "2" Then
                                     MsgBox(Msg)
                                     Exit Sub
                                 End If
                             Else
                                 Msg = "仪器不是3000系列"
 
-                                If s = "2" Then
+                                If SeriesDigit = "2" Then
                                     MsgBox(Msg)
                                     Exit Sub
                                 End If
@@ -456,8 +456,8 @@ Public Class frmSendOutProgress
         Dim Cur As Windows.Forms.Cursor
         Cur = Me.Cursor
         Dim i As Long
-        Dim n As Byte()
-        Dim y() As Byte
+        Dim WaveBytes As Byte()
+        Dim ChunkBytes() As Byte
         Dim indexing As Long
         Dim TotalSets As Long
         Dim msg As String
@@ -552,9 +552,9 @@ Public Class frmSendOutProgress
                             ThisSectionLen = WaveLength - SectionLength * (j - 1)
                         End If
                     End If
-                    Dim BNa As String = AFG.getidn
-                    s = Mid(BNa, 15, 1)
-                    If s = "2" Then
+                    Dim IDN As String = AFG.getidn
+                    SeriesDigit = Mid(IDN, 15, 1)
+                    If SeriesDigit = "2" Then
                         If mdiMain.languageOK Then
                             msg = "SORRY ! AFG2000 don't open this function now !"
                             MsgBox(msg)
@@ -571,33 +571,33 @@ Public Class frmSendOutProgress
                     DataLen = 0
                     IsSectionReadFinished = False
                     dataSendTS = timeGetTime
-                    Dim CurPartFinishedPercent As Double
+                    Dim FinishedFraction As Double
                     Do ' The whole loop for read the whole wave. Including the wave data come in several serial data-package.
-                        DataArrived = AFG.ReadbyBytes(y)
-                        BufLen = y.Length
+                        DataArrived = AFG.ReadbyBytes(ChunkBytes)
+                        BufLen = ChunkBytes.Length
                         DataLen += BufLen
                         If BufLen > 0 Then
                             dataSendTS = timeGetTime
                         End If
                         If BufLen > 0 And DataArrived Then
-                            ' n grows by each arrived chunk. ReDim Preserve copies the whole array
-                            ' each time, so the cost grows with the data read so far.
-                            If IsNothing(n) Then
-                                ReDim n(BufLen - 1)
-                                y.CopyTo(n, 0)
+                            ' WaveBytes grows by each arrived chunk. ReDim Preserve copies the whole
+                            ' array each time, so the cost grows with the data read so far.
+                            If IsNothing(WaveBytes) Then
+                                ReDim WaveBytes(BufLen - 1)
+                                ChunkBytes.CopyTo(WaveBytes, 0)
                             Else
-                                indexing = UBound(n)
-                                ReDim Preserve n(indexing + BufLen)
-                                y.CopyTo(n, indexing + 1)
+                                indexing = UBound(WaveBytes)
+                                ReDim Preserve WaveBytes(indexing + BufLen)
+                                ChunkBytes.CopyTo(WaveBytes, indexing + 1)
                             End If
-                            ' This is a fraction from 0 to 1 of the whole wave at two bytes per
-                            ' point, not a percentage. Example: 5,000 of 20,000 expected bytes
-                            ' after 3,000 ms give 0.25 and a bar of 25. The estimate is
-                            ' 3000/25*75/1000 = 9, shown as 10 s.
-                            CurPartFinishedPercent = (n.Length / (2 * WaveLength))
+                            ' The share of the whole wave read so far, from 0 to 1, at two bytes
+                            ' per point. Example: 5,000 of 20,000 expected bytes after 3,000 ms
+                            ' give 0.25 and a bar of 25. The estimate is 3000/25*75/1000 = 9,
+                            ' shown as 10 s.
+                            FinishedFraction = (WaveBytes.Length / (2 * WaveLength))
 
-                            MinSec = CInt((timeGetTime - ts) / (CurPartFinishedPercent * 100) * (100 - CurPartFinishedPercent * 100) / 1000)
-                            ProgressBar2.Value = CInt(CurPartFinishedPercent * 100)
+                            MinSec = CInt((timeGetTime - ts) / (FinishedFraction * 100) * (100 - FinishedFraction * 100) / 1000)
+                            ProgressBar2.Value = CInt(FinishedFraction * 100)
                             ' Keeps the smallest non-negative estimate, so the shown time only
                             ' falls.
                             If WaitLen > MinSec And MinSec >= 0 Then
@@ -630,11 +630,11 @@ Public Class frmSendOutProgress
                 Application.DoEvents()
                 ' With no data, or after a cancel, WaveData is left as passed in; the caller
                 ' treats Nothing as nothing read.
-                If Not IsNothing(n) And Not ImCancel Then
+                If Not IsNothing(WaveBytes) And Not ImCancel Then
                     ' An odd trailing byte is dropped. Example: 20,001 bytes give 10,000 points.
-                    ReDim WaveData(Int(n.Length / 2) - 1)
+                    ReDim WaveData(Int(WaveBytes.Length / 2) - 1)
                     For i = 0 To UBound(WaveData)
-                        WaveData(i) = BitConverter.ToInt16(n, i * 2)
+                        WaveData(i) = BitConverter.ToInt16(WaveBytes, i * 2)
                     Next i
                 End If
                 ProgressBar2.Value = ProgressBar2.Maximum
@@ -670,7 +670,7 @@ Public Class frmSendOutProgress
         Try
             Dim ts As Long
             Dim l As Long
-            Dim tos As Integer = 10000
+            Dim MinTimeRemain As Integer = 10000
             ts = timeGetTime
             AFG.mbSession.SynchronizeCallbacks = True
             WriteCompleted = False
@@ -688,11 +688,11 @@ Public Class frmSendOutProgress
                 ' exceed 100, and the bar is then left as is.
                 Pct = ((timeGetTime - ts) * 100) / (SpendPerKB * (cmdByte.Length / 1000))
                 If Pct > 0 Then
-                    Dim MinuteCount As Integer
-                    MinuteCount = CInt((timeGetTime - ts) / Pct * (100 - Pct) / 1000 + 1)
-                    If tos > MinuteCount Then
-                        tos = MinuteCount
-                        lblProgressMsg.Text = "Evaluating remaining : " & tos & " Sec."
+                    Dim ThisTimeRemain As Integer
+                    ThisTimeRemain = CInt((timeGetTime - ts) / Pct * (100 - Pct) / 1000 + 1)
+                    If MinTimeRemain > ThisTimeRemain Then
+                        MinTimeRemain = ThisTimeRemain
+                        lblProgressMsg.Text = "Evaluating remaining : " & MinTimeRemain & " Sec."
                     End If
                     If Pct < ProgressBar1.Maximum Then ProgressBar1.Value = CInt(Pct)
                     System.Windows.Forms.Application.DoEvents()
